@@ -154,6 +154,10 @@ Public Class Form1
         ab.ShowDialog()
     End Sub
 
+    Private Sub Menu3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu3.Click
+        Me.Close()
+    End Sub
+
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         btnRefresh.Enabled = False
