@@ -15,11 +15,11 @@ Partial Class Form1
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents mnuMain As System.Windows.Forms.MainMenu
-    Friend WithEvents mymenu As System.Windows.Forms.MenuItem
-    Friend WithEvents menu1 As System.Windows.Forms.MenuItem
-    Friend WithEvents Menu3 As System.Windows.Forms.MenuItem
-    Friend WithEvents mymenu1 As System.Windows.Forms.MenuItem
-    Friend WithEvents menu4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSettings As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAutoBackup As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.MenuItem
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents tbxSourceFolder As System.Windows.Forms.TextBox
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
@@ -36,11 +36,11 @@ Partial Class Form1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.mnuMain = New System.Windows.Forms.MainMenu
-        Me.mymenu = New System.Windows.Forms.MenuItem
-        Me.menu1 = New System.Windows.Forms.MenuItem
-        Me.Menu3 = New System.Windows.Forms.MenuItem
-        Me.mymenu1 = New System.Windows.Forms.MenuItem
-        Me.menu4 = New System.Windows.Forms.MenuItem
+        Me.mnuSettings = New System.Windows.Forms.MenuItem
+        Me.mnuAutoBackup = New System.Windows.Forms.MenuItem
+        Me.mnuExit = New System.Windows.Forms.MenuItem
+        Me.mnuHelp = New System.Windows.Forms.MenuItem
+        Me.mnuAbout = New System.Windows.Forms.MenuItem
         Me.Label1 = New System.Windows.Forms.Label
         Me.tbxSourceFolder = New System.Windows.Forms.TextBox
         Me.btnBrowse = New System.Windows.Forms.Button
@@ -54,38 +54,38 @@ Partial Class Form1
         '
         'mnuMain
         '
-        Me.mnuMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mymenu, Me.mymenu1})
+        Me.mnuMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuSettings, Me.mnuHelp})
         '
-        'mymenu
+        'mnuSettings
         '
-        Me.mymenu.Index = 0
-        Me.mymenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menu1, Me.Menu3})
-        Me.mymenu.Text = "设置"
+        Me.mnuSettings.Index = 0
+        Me.mnuSettings.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuAutoBackup, Me.mnuExit})
+        Me.mnuSettings.Text = "设置"
         '
-        'menu1
+        'mnuAutoBackup
         '
-        Me.menu1.Checked = True
-        Me.menu1.Index = 0
-        Me.menu1.Shortcut = System.Windows.Forms.Shortcut.F2
-        Me.menu1.Text = "自动备份"
+        Me.mnuAutoBackup.Checked = True
+        Me.mnuAutoBackup.Index = 0
+        Me.mnuAutoBackup.Shortcut = System.Windows.Forms.Shortcut.F2
+        Me.mnuAutoBackup.Text = "自动备份"
         '
-        'Menu3
+        'mnuExit
         '
-        Me.Menu3.Index = 1
-        Me.Menu3.Shortcut = System.Windows.Forms.Shortcut.AltF4
-        Me.Menu3.Text = "退出"
+        Me.mnuExit.Index = 1
+        Me.mnuExit.Shortcut = System.Windows.Forms.Shortcut.AltF4
+        Me.mnuExit.Text = "退出"
         '
-        'mymenu1
+        'mnuHelp
         '
-        Me.mymenu1.Index = 1
-        Me.mymenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.menu4})
-        Me.mymenu1.Text = "帮助"
+        Me.mnuHelp.Index = 1
+        Me.mnuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuAbout})
+        Me.mnuHelp.Text = "帮助"
         '
-        'menu4
+        'mnuAbout
         '
-        Me.menu4.Index = 0
-        Me.menu4.Shortcut = System.Windows.Forms.Shortcut.F1
-        Me.menu4.Text = "关于"
+        Me.mnuAbout.Index = 0
+        Me.mnuAbout.Shortcut = System.Windows.Forms.Shortcut.F1
+        Me.mnuAbout.Text = "关于"
         '
         'Label1
         '

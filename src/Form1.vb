@@ -14,8 +14,8 @@ Public Class Form1
         Application.Run(New Form1)
     End Sub
     ''' <summary>
-    ''' Starts True to match menu1, which the designer creates checked; menu1_Click keeps the two in
-    ''' step.
+    ''' Starts True to match mnuAutoBackup, which the designer creates checked; mnuAutoBackup_Click
+    ''' keeps the two in step.
     ''' </summary>
     Dim is_backup As Boolean = True
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
@@ -149,12 +149,12 @@ Public Class Form1
         searchFileAndFolder()
     End Sub
 
-    Private Sub menu4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menu4.Click
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         Dim ab As New Help_about
         ab.ShowDialog()
     End Sub
 
-    Private Sub Menu3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu3.Click
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         Me.Close()
     End Sub
 
@@ -164,12 +164,12 @@ Public Class Form1
 
     End Sub
 
-    Private Sub menu1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menu1.Click
-        If Not menu1.Checked Then
-            menu1.Checked = True
+    Private Sub mnuAutoBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAutoBackup.Click
+        If Not mnuAutoBackup.Checked Then
+            mnuAutoBackup.Checked = True
             is_backup = True
         Else
-            menu1.Checked = False
+            mnuAutoBackup.Checked = False
             is_backup = False
         End If
 

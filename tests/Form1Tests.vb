@@ -104,7 +104,7 @@ Public Class Form1Tests
                 End Sub)
         Assert.Equal("G-CleanNet", main.Text)
         Assert.Equal("设置 自动备份:F2 退出:AltF4 帮助 关于:F1", menus)
-        Assert.True(main.menu1.Checked)
+        Assert.True(main.mnuAutoBackup.Checked)
         Assert.False(refreshEnabled)
     End Sub
 
@@ -156,26 +156,26 @@ Public Class Form1Tests
 
     <Fact>
     Sub AutoBackup_TogglesAndWhenOffDeleteRemovesForGood()
-        Run("menu1_Click")
-        Assert.False(f.menu1.Checked)
+        Run("mnuAutoBackup_Click")
+        Assert.False(f.mnuAutoBackup.Checked)
         ListAllSelected("_a.txt", "_b/f.txt")
         Run("btnDel_Click", "Yes")
         Assert.Empty(IO.Directory.GetFileSystemEntries(src))
         Assert.Equal({Backup, "src"}, IO.Directory.GetFileSystemEntries(dir).Select(Function(p) IO.Path.GetFileName(p)).OrderBy(Function(p) p))
         Assert.Empty(IO.Directory.GetFileSystemEntries(Backup))
-        Run("menu1_Click")
-        Assert.True(f.menu1.Checked)
+        Run("mnuAutoBackup_Click")
+        Assert.True(f.mnuAutoBackup.Checked)
     End Sub
 
     <Fact>
     Sub About_OpensHelpAboutWhichItsButtonCloses()
-        Run("menu4_Click", "确定")
+        Run("mnuAbout_Click", "确定")
         Assert.Equal({"Help_about"}, shown)
     End Sub
 
     <Fact>
     Sub Exit_EndsTheProgram()
-        RunMain(Sub(w) w.Menu3.PerformClick())
+        RunMain(Sub(w) w.mnuExit.PerformClick())
         Assert.Empty(shown)
     End Sub
 
