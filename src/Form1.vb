@@ -20,8 +20,6 @@ Public Class Form1
     Dim is_backup As Boolean = True
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim FolderBrowserDialog1 As New System.Windows.Forms.FolderBrowserDialog
-        Dim bffolder As New clearTrash.BrowseFolder
-        Dim StrFolderPath As String = ""
 
         ' Cleared first, so a cancelled dialog, which leaves the path empty and skips the search,
         ' also leaves an empty list.
